@@ -235,4 +235,68 @@ Partial Public Class Form1
         myProcess.WaitForExit()
     End Sub
 
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Label14_Click(sender, e)
+    End Sub
+
+    Private Sub ArchivioLibrettiElaboratiToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArchivioLibrettiElaboratiToolStripMenuItem.Click, ToolStripComboBox1.Click
+        ' Clearing the items would also clear the text that ToolStripMenuItem1_Click reads.
+        Dim Testo As String = ToolStripComboBox1.Text
+        ToolStripComboBox1.Items.Clear()
+        If IO.Directory.Exists(CartellaOK_Geo & "\RISORSE\PregeoBackup") Then
+            For Each Backup As String In IO.Directory.GetDirectories(CartellaOK_Geo & "\RISORSE\PregeoBackup")
+                ToolStripComboBox1.Items.Add(IO.Path.GetFileName(Backup))
+            Next
+        End If
+        ToolStripComboBox1.Text = Testo
+    End Sub
+
+    Private Function LeggiArchivio(ByVal Sql As String, Optional ByVal Nome As String = "") As SqliteDataReader
+        ' Native SQLite sees no Mono path mapping, so it gets the platform's separator; no pool keeps
+        ' the archive open between reads.
+        Dim Archivio As New SqliteConnectionStringBuilder With {.DataSource = Label14.Text.Replace("\", IO.Path.DirectorySeparatorChar), .Mode = SqliteOpenMode.ReadOnly, .Pooling = False}
+        Dim Conn As New SqliteConnection(Archivio.ToString())
+        Conn.Open()
+        Dim Cmd As SqliteCommand = Conn.CreateCommand()
+        Cmd.CommandText = Sql
+        Cmd.Parameters.AddWithValue("$Nome", Nome)
+        Return Cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    End Function
+
+    Private Sub RicaricaPregeo()
+        ListBox5.Items.Clear()
+        Libretto = ""
+        Elaborazione = ""
+        NomeEstrattoEMP = ""
+        Estratto = ""
+        TextBox1.Text = ""
+        If Not IO.File.Exists(Label14.Text) Then Exit Sub
+        Using Righe As SqliteDataReader = LeggiArchivio("SELECT NOME FROM LIBRETTI")
+            While Righe.Read()
+                ListBox5.Items.Add(Righe(0).ToString())
+            End While
+        End Using
+    End Sub
+
+    Private Sub ListBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox5.SelectedIndexChanged
+        If ListBox5.SelectedIndex < 0 Then Exit Sub
+        Dim Punti As String
+        Using Riga As SqliteDataReader = LeggiArchivio("SELECT LIBRETTO, ELABORAZIONE, ESTRATTO, TITOLARI, PUNTI_ELABORATI FROM LIBRETTI WHERE NOME = $Nome", ListBox5.SelectedItem)
+            Riga.Read()
+            Libretto = Riga(0).ToString()
+            Elaborazione = Riga(1).ToString()
+            NomeEstrattoEMP = Riga(2).ToString()
+            TextBox1.Text = Riga(3).ToString()
+            Punti = Riga(4).ToString()
+        End Using
+        Estratto = ""
+        If IO.File.Exists(CartellaEstratti & NomeEstrattoEMP) Then Estratto = IO.File.ReadAllText(CartellaEstratti & NomeEstrattoEMP)
+        My.Computer.FileSystem.WriteAllText(CartellaOK_Geo & "\TEMP\ESPORTA_LIBRETTO.TXT", Libretto, False)
+        If Punti = "" Then
+            IO.File.Delete(CartellaOK_Geo & "\TEMP\ESPORTA_PUNTI_ELABORATI.TXT")
+        Else
+            My.Computer.FileSystem.WriteAllText(CartellaOK_Geo & "\TEMP\ESPORTA_PUNTI_ELABORATI.TXT", Punti, False)
+        End If
+    End Sub
+
 End Class
