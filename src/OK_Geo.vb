@@ -1,7 +1,7 @@
 Module OK_Geo
-    ' Both folders come from App.config; relative ones start from the working folder.
-    Public CartellaOK_Geo As String = If(Configuration.ConfigurationManager.AppSettings("CartellaOK_Geo"), "OK_Geo")
-    Public DrivePregeoProg As String = If(Configuration.ConfigurationManager.AppSettings("DrivePregeoProg"), ".")
+    ' Both folders come from App.config, relative to the working folder.
+    Public CartellaOK_Geo As String = IO.Path.GetFullPath(If(Configuration.ConfigurationManager.AppSettings("CartellaOK_Geo"), "OK_Geo"))
+    Public DrivePregeoProg As String = IO.Path.GetFullPath(If(Configuration.ConfigurationManager.AppSettings("DrivePregeoProg"), "."))
     Public CartellaEstratti As String
     Public ModuloDaAttivare As String
 

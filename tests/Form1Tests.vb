@@ -1,12 +1,17 @@
 Public Class Form1Tests
     Private ReadOnly Finestra As Form1
 
-    ' Each test works in a new working folder, as the README's example makes it: the archive built
-    ' from stubs/Arch2.sql and OK_Geo\TEMP.
+    Private Shared ReadOnly Lavoro As String = IO.Path.Combine(IO.Path.GetTempPath(), "OKOmniaGeoTests")
+
+    ' Each test works in a new working folder, made as the README's example makes it.
     Public Sub New()
-        Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+        Environment.CurrentDirectory = IO.Path.GetTempPath()
+        If IO.Directory.Exists(Lavoro) Then IO.Directory.Delete(Lavoro, True)
+        Environment.CurrentDirectory = IO.Directory.CreateDirectory(Lavoro).FullName
         IO.Directory.CreateDirectory("OK_Geo/TEMP")
         IO.Directory.CreateDirectory("Pregeo/Estratti")
+        Process.Start("ln", "-s TEMP OK_Geo/temp").WaitForExit()
+        Process.Start("ln", "-s Pregeo pregeo").WaitForExit()
         CreaArchivio("Pregeo/Arch/Arch2.DB")
         Finestra = New Form1()
         Finestra.Show()
@@ -28,7 +33,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ApreLArchivioPregeo()
-        Assert.Equal(".\Pregeo\Arch\Arch2.DB", Finestra.Label14.Text)
+        Assert.Equal(Lavoro & "\Pregeo\Arch\Arch2.DB", Finestra.Label14.Text)
         Assert.Equal({"Libretto 1", "Libretto 2"}, Finestra.ListBox5.Items.Cast(Of String)())
     End Sub
 
