@@ -58,7 +58,6 @@ Partial Public Class Form1
         Me.Button12 = New System.Windows.Forms.Button()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button3 = New System.Windows.Forms.Button()
-        Me.SuspendLayout()
         '
         'MenuStrip1
         '
@@ -180,8 +179,6 @@ Partial Public Class Form1
         Me.Controls.Add(Me.MenuStrip1)
         Me.MainMenuStrip = Me.MenuStrip1
         Me.Text = "OK OmniaGeo"
-        Me.ResumeLayout(False)
-        Me.PerformLayout()
     End Sub
 #End Region
 

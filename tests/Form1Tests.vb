@@ -1,7 +1,6 @@
 Public Class Form1Tests
-    Private ReadOnly Finestra As Form1
-
     Private Shared ReadOnly Lavoro As String = IO.Path.Combine(IO.Path.GetTempPath(), "OKOmniaGeoTests")
+    Private ReadOnly Finestra As Form1
 
     ' Each test works in a new working folder, made as the README's example makes it.
     Public Sub New()
@@ -26,9 +25,19 @@ Public Class Form1Tests
         End Using
     End Sub
 
-    ' Clicks a control that has no PerformClick, as the mouse would.
-    Private Shared Sub Clicca(ByVal Controllo As Object)
-        Controllo.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Controllo, {EventArgs.Empty})
+    ' Runs Azione, answers the message box it shows with Risposta and gives back its text.
+    Private Shared Function Messaggio(ByVal Azione As Action, Optional ByVal Risposta As DialogResult = DialogResult.OK) As String
+        Dim Testo As String = Nothing
+        Using Orologio As New Timer With {.Interval = 100, .Enabled = True}
+            AddHandler Orologio.Tick, Sub() Rispondi(Application.OpenForms(Application.OpenForms.Count - 1), Risposta, Testo)
+            Azione()
+        End Using
+        Return Testo
+    End Function
+
+    Private Shared Sub Rispondi(ByVal Scatola As Form, ByVal Risposta As DialogResult, ByRef Testo As String)
+        Testo = Scatola.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Scatola)
+        Scatola.DialogResult = Risposta
     End Sub
 
     <Fact>
@@ -41,8 +50,64 @@ Public Class Form1Tests
     Public Sub Label14RicaricaLArchivioELasciaVuotoSeManca()
         Finestra.ListBox5.SelectedIndex = 0
         IO.File.Delete("Pregeo/Arch/Arch2.DB")
-        Clicca(Finestra.Label14)
+        GetType(Label).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Finestra.Label14, {EventArgs.Empty})
         Assert.Empty(Finestra.ListBox5.Items)
         Assert.Equal("", Finestra.TextBox1.Text & Finestra.Elaborazione)
+    End Sub
+
+    <Fact>
+    Public Sub SceltoUnLibrettoNeCaricaIDati()
+        IO.File.WriteAllText("Pregeo/Estratti/101.EMP", "ESTRATTO")
+        Finestra.ListBox5.SelectedIndex = 0
+        Assert.Equal("0|ELABORAZIONE 1|" & vbCrLf & "7|12|A|" & vbCrLf & "7|0|B|" & vbCrLf, Finestra.Elaborazione)
+        Assert.Equal("ESTRATTO", Finestra.Estratto)
+        Assert.Equal("0|LIBRETTO 1|" & vbCrLf & "1|PF01|", IO.File.ReadAllText("OK_Geo/TEMP/ESPORTA_LIBRETTO.TXT"))
+        Assert.Equal("PF01|100.00|200.00|", IO.File.ReadAllText("OK_Geo/TEMP/ESPORTA_PUNTI_ELABORATI.TXT"))
+        Finestra.ListBox5.SelectedIndex = 1
+        Assert.Equal("", Finestra.Estratto)
+        Assert.False(IO.File.Exists("OK_Geo/TEMP/ESPORTA_PUNTI_ELABORATI.TXT"))
+    End Sub
+
+    <Fact>
+    Public Sub IlMenuElencaIBackup()
+        Finestra.ArchivioLibrettiElaboratiToolStripMenuItem.PerformClick()
+        Assert.Empty(Finestra.ToolStripComboBox1.Items)
+        IO.Directory.CreateDirectory("OK_Geo/RISORSE/PregeoBackup/Backup1")
+        Finestra.ToolStripComboBox1.PerformClick()
+        Assert.Equal({"Backup1"}, Finestra.ToolStripComboBox1.Items.Cast(Of String)())
+        Assert.Equal("Archivio Backup", Finestra.ToolStripComboBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ApreIlBackupScelto()
+        Assert.Equal("Selezionare un Backup!", Messaggio(AddressOf Finestra.ToolStripMenuItem1.PerformClick))
+        IO.File.Delete("Pregeo/Arch/Arch2.DB")
+        CreaArchivio("OK_Geo/RISORSE/PregeoBackup/Backup1/arch2.db")
+        Finestra.ToolStripComboBox1.Text = "Backup1"
+        Finestra.ToolStripMenuItem1.PerformClick()
+        Assert.Equal(2, Finestra.ListBox5.Items.Count)
+        Assert.Equal(Finestra.Label14.Text, IO.File.ReadAllText("OK_Geo/TEMP/CARTELLAARCH2.TXT"))
+        Assert.False(Finestra.Button1.Enabled Or Finestra.Button3.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Button8CopiaITitolari()
+        Finestra.ListBox5.SelectedIndex = 0
+        Assert.Equal("Titolari Copiati!", Messaggio(AddressOf Finestra.Button8.PerformClick))
+        Assert.Equal("ROSSI MARIO" & vbCrLf & "BIANCHI ANNA", Clipboard.GetText())
+    End Sub
+
+    ' In a test, Application.StartupPath is the test host's folder: a job that starts a module from
+    ' there gets as far as Process.Start, which finds nothing.
+    <Fact>
+    Public Sub Button9EButton11PreparanoIlLibretto()
+        IO.File.WriteAllText("Pregeo/Estratti/101.EMP", "X|1|" & vbCrLf & "Y|2|" & vbCrLf)
+        IO.File.WriteAllText("Pregeo/Estratti/101.PNG", "PNG")
+        Finestra.ListBox5.SelectedIndex = 0
+        Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf Finestra.Button9.PerformClick)
+        Assert.Equal("0|AUTOALLESTITO|0|0|0|0|0|0|0|0|" & vbCrLf & "7|12|A|1|1|1|" & vbCrLf & "7|0|B|" & vbCrLf & "Y|2|" & vbCrLf, IO.File.ReadAllText("OK_Geo/TEMP/9999.EMP"))
+        IO.File.Delete("OK_Geo/TEMP/9999.PNG")
+        Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf Finestra.Button11.PerformClick)
+        Assert.True(IO.File.Exists("OK_Geo/TEMP/9999.PNG"))
     End Sub
 End Class
