@@ -13,7 +13,7 @@ Partial Public Class Form1
     Friend WithEvents Label14 As System.Windows.Forms.Label
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
 
-    Private Sub AzzeraTAFPregeoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AzzeraTAFPregeoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AzzeraTAFPregeoToolStripMenuItem.Click
         If IO.File.Exists(DrivePregeoProg & "\fiducial\dati\TAF.DB") = True Then
             Dim Risp As DialogResult
             ' Any answer other than Yes leaves the file in place. If the file is missing, nothing
@@ -105,7 +105,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub ListBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         'Esporta_Libretto
         If ListBox5.SelectedIndex < 0 Then
             MsgBox("Selezionare un Libretto!")
@@ -114,7 +114,7 @@ Partial Public Class Form1
         Process.Start(CartellaOK_Geo & "\TEMP\ESPORTA_LIBRETTO.TXT")
     End Sub
 
-    Private Sub ListBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         'Visualizzatore
         If ListBox5.SelectedIndex < 0 Then
             MsgBox("Selezionare un Libretto!")
@@ -128,7 +128,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         If Elaborazione = "" Then
             MsgBox("Non ho trovato nessuna elaborazione da copiare!")
             Exit Sub

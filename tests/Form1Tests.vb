@@ -110,4 +110,44 @@ Public Class Form1Tests
         Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf Finestra.Button11.PerformClick)
         Assert.True(IO.File.Exists("OK_Geo/TEMP/9999.PNG"))
     End Sub
+
+    <Fact>
+    Public Sub Button7ApreLElaborazioneInNotepad()
+        Finestra.ListBox5.SelectedIndex = 0
+        Finestra.Button7.PerformClick()
+        Assert.Equal(Finestra.Elaborazione & vbCrLf, IO.File.ReadAllText("OK_Geo/TEMP/elaborazione.TXT"))
+        Assert.True(Threading.SpinWait.SpinUntil(Function() IO.File.Exists("notepad.log"), 5000))
+    End Sub
+
+    <Fact>
+    Public Sub Button10EButton12VoglionoIlLibrettoEISuoiPunti()
+        Assert.Equal("Selezionare un Libretto!", Messaggio(AddressOf Finestra.Button12.PerformClick))
+        Finestra.ListBox5.SelectedIndex = 1
+        Assert.Equal("Punti Elaborati non trovati!", Messaggio(AddressOf Finestra.Button10.PerformClick))
+    End Sub
+
+    <Fact>
+    Public Sub AzzeraTAFEliminaIlFileSoloSeConfermato()
+        IO.Directory.CreateDirectory("fiducial/dati")
+        IO.File.WriteAllText("fiducial/dati/TAF.DB", "")
+        Messaggio(AddressOf Finestra.AzzeraTAFPregeoToolStripMenuItem.PerformClick, DialogResult.No)
+        Assert.True(IO.File.Exists("fiducial/dati/TAF.DB"))
+        Messaggio(AddressOf Finestra.AzzeraTAFPregeoToolStripMenuItem.PerformClick, DialogResult.Yes)
+        Assert.False(IO.File.Exists("fiducial/dati/TAF.DB"))
+    End Sub
+
+    <Fact>
+    Public Sub IstantaneaEArchivioBackupAvvianoIModuli()
+        Clipboard.SetText("VECCHIO")
+        Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf Finestra.ToolStripButton11.PerformClick)
+        Assert.False(Clipboard.ContainsText())
+        Assert.Throws(Of ComponentModel.Win32Exception)(AddressOf Finestra.ApriArchivioBackupToolStripMenuItem.PerformClick)
+    End Sub
+
+    <Fact>
+    Public Sub ToolStripButton12CreaIlCollegamento()
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+        Finestra.ToolStripButton12.PerformClick()
+        Assert.Equal(Application.ExecutablePath, IO.File.ReadAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "Omnia Geo.lnk")))
+    End Sub
 End Class
