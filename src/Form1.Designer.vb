@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports System.IO.Compression
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Form1
