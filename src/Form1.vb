@@ -40,17 +40,17 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
-        Dim BccBcc As String = ToolStripComboBox1.Text
+        Dim NomeBackup As String = ToolStripComboBox1.Text
         ' "Archivio Backup" is the placeholder text, not a backup name, and the check ignores
         ' case.
-        If UCase(BccBcc) = "ARCHIVIO BACKUP" Then
+        If UCase(NomeBackup) = "ARCHIVIO BACKUP" Then
             MsgBox("Selezionare un Backup!")
             Exit Sub
         End If
-        Dim Cartella As String = CartellaOK_Geo & "\RISORSE\PregeoBackup\" & BccBcc & "\arch2.db"
+        Dim Cartella As String = CartellaOK_Geo & "\RISORSE\PregeoBackup\" & NomeBackup & "\arch2.db"
         My.Computer.FileSystem.WriteAllText(OK_Geo.CartellaOK_Geo & "\temp\CARTELLAARCH2.TXT", Cartella, False, System.Text.Encoding.ASCII)
         Label14.Text = Cartella
-        CartellaEstratti = CartellaOK_Geo & "\RISORSE\PregeoBackup\" & BccBcc & "\Estratti\"
+        CartellaEstratti = CartellaOK_Geo & "\RISORSE\PregeoBackup\" & NomeBackup & "\Estratti\"
         ' Both buttons stay disabled while a backup archive is shown; Label14_Click turns them
         ' back on.
         Button1.Enabled = False
