@@ -105,7 +105,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub ListBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         'Esporta_Libretto
         If ListBox5.SelectedIndex < 0 Then
             MsgBox("Selezionare un Libretto!")
@@ -114,7 +114,7 @@ Partial Public Class Form1
         Process.Start(CartellaOK_Geo & "\TEMP\ESPORTA_LIBRETTO.TXT")
     End Sub
 
-    Private Sub ListBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         'Visualizzatore
         If ListBox5.SelectedIndex < 0 Then
             MsgBox("Selezionare un Libretto!")
@@ -128,7 +128,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         If Elaborazione = "" Then
             MsgBox("Non ho trovato nessuna elaborazione da copiare!")
             Exit Sub
